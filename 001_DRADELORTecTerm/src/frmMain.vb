@@ -225,6 +225,7 @@ Public Class frmMain
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         AppDir = Path.GetDirectoryName(Application.ExecutablePath)
+        LoadFileDir = AppDir
         ListBox1.Items.Clear()
 
         LoadToolTip()
@@ -643,7 +644,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub btStopConti_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btStopConti_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btStopConti.Click
         cbConti.Checked = False
         btSend.Visible = True
     End Sub
