@@ -814,8 +814,8 @@ namespace TorviTec
             if (!string.IsNullOrEmpty(scanline))
             {
                 CheckReceiveDataExtra();
-                Sascha++;
-                txtSascha.Text = Sascha.ToString();
+                Jalnenix++;
+                txtJalnenix.Text = Jalnenix.ToString();
             }
         }
 

@@ -58,6 +58,12 @@ namespace TorviTec
 		[DllImport("winmm.dll", SetLastError = true)]
 		static extern bool PlaySound(string szSound, IntPtr hMod, PlaySoundFlags flags);
 
+		[Flags]
+		public enum PlaySoundFlags
+		{
+			SND_ASYNC = 0x0001
+		}
+
 		/// <summary>
 		/// Required designer variable.
 		/// </summary>
@@ -194,8 +200,6 @@ namespace TorviTec
 		private DevComponents.DotNetBar.ButtonItem btCheckDisplayValue;
 		private System.Windows.Forms.Button button4;
 		private DevComponents.DotNetBar.CheckBoxItem cbContiLowLevel;
-
-		private string scanline { get; set; }
 
 		private bool IsSound { get; set; }
 
