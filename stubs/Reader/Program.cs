@@ -23,6 +23,7 @@ namespace Reader
         static string tagType, uid;
         static string[] blocks;
         static TextWriter output;
+        static readonly StringBuilder reply = new StringBuilder();
 
         static void Main(string[] args)
         {
@@ -42,15 +43,22 @@ namespace Reader
                 if (b == '\r' || b == '\n')
                 {
                     if (line.Length > 0)
+                    {
                         Answer(line.ToString());
+                        Send();
+                    }
                     line.Clear();
                     continue;
                 }
                 line.Append((char)b);
+                // With echo on (register 0E), each character goes back as it comes.
+                if (config.ContainsKey("0E") && config["0E"] == "01")
+                    output.Write((char)b);
                 // The Bluetooth module's command mode is asked for without a CR.
                 if (line.ToString() == "$$$")
                 {
                     Reply("CMD");
+                    Send();
                     line.Clear();
                 }
             }
@@ -58,7 +66,16 @@ namespace Reader
 
         static void Reply(string text)
         {
-            output.Write(text + "\r");
+            reply.Append(text + "\r");
+        }
+
+        /// <summary>
+        /// A reply goes out in one piece, however many lines it has.
+        /// </summary>
+        static void Send()
+        {
+            output.Write(reply.ToString());
+            reply.Clear();
         }
 
         static DateTime Clock()

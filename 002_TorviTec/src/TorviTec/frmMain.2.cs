@@ -1136,13 +1136,13 @@ namespace TorviTec
             string bin = IntToBin(i, 4);
             char[] cc = bin.ToCharArray();
 
-            // Reads the four-character binary string from the left: "05" gives "0101", which
-            // checks cbFont and cbDisplayHex. Only the first four characters are used, so "1F" is
-            // read as "1111".
-            cbDisplay.Checked = cc[0] == '1';
-            cbFont.Checked = cc[1] == '1';
-            cbDisplayOffReading.Checked = cc[2] == '1';
-            cbDisplayHex.Checked = cc[3] == '1';
+            // The reverse of CheckDisplayBits, read from the right: cbDisplay is the lowest bit, so
+            // "05" gives "0101", which checks cbDisplay and cbDisplayOffReading. Only the last four
+            // characters are used, so "1F" is read as "1111".
+            cbDisplay.Checked = cc[cc.Length - 1] == '1';
+            cbFont.Checked = cc[cc.Length - 2] == '1';
+            cbDisplayOffReading.Checked = cc[cc.Length - 3] == '1';
+            cbDisplayHex.Checked = cc[cc.Length - 4] == '1';
             exBarGroupDisplay.Text = "Display[" + value + "]";
         }
 
