@@ -31,8 +31,11 @@ Public Module Rig
         Return reader
     End Function
 
+    ''' <summary>
+    ''' Ends socat as a user does, so that it removes its link.
+    ''' </summary>
     Public Sub StopReader(reader As Process)
-        If Not reader.HasExited Then reader.Kill()
+        If Not reader.HasExited Then Process.Start("kill", reader.Id.ToString()).WaitForExit()
         reader.WaitForExit()
     End Sub
 

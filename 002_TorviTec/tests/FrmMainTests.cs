@@ -116,11 +116,11 @@ namespace TorviTec.Tests
         }
 
         [Fact]
-        public void TypeNamesComeFromTheHexCode()
+        public void TypeNamesComeFromTheDecimalCode()
         {
-            Assert.Equal("14443 - A", frm.GetTypName("2A"));
+            Assert.Equal("14443 - A", frm.GetTypName("42"));
             Assert.Equal("FDX - B", frm.GetTypName("06"));
-            Assert.Equal("unknown", frm.GetTypName("2B"));
+            Assert.Equal("unknown", frm.GetTypName("43"));
             Assert.Equal("No Tag", frm.GetTypName("xyz"));
         }
 

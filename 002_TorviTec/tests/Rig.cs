@@ -38,10 +38,13 @@ namespace TorviTec.Tests
             return reader;
         }
 
+        /// <summary>
+        /// Ends socat as a user does, so that it removes its link.
+        /// </summary>
         public static void StopReader(Process reader)
         {
             if (!reader.HasExited)
-                reader.Kill();
+                Process.Start("kill", reader.Id.ToString()).WaitForExit();
             reader.WaitForExit();
         }
 

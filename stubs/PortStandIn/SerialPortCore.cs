@@ -52,11 +52,11 @@ namespace PortStandIn
         public event SerialErrorReceivedEventHandler ErrorReceived;
 
         /// <summary>
-        /// The ports that exist: the COM* entries of the working folder.
+        /// The ports that exist: the COM* entries of the working folder that lead to a device.
         /// </summary>
         public static string[] GetPortNames()
         {
-            return Directory.GetFileSystemEntries(".", "COM*").Select(Path.GetFileName).OrderBy(n => n).ToArray();
+            return Directory.GetFileSystemEntries(".", "COM*").Where(File.Exists).Select(Path.GetFileName).OrderBy(n => n).ToArray();
         }
 
         public void Open()

@@ -238,9 +238,10 @@ namespace TorviTec
 
 		public string GetTypName(string value)
 		{
-			// The incoming code goes through HexToInt before the lookup, so callers pass the code
-			// as text, not as an int.
-			int index = HexToInt(value);
+			// The code is the decimal number the reader sends as text, as in "42" for 14443 - A
+			// (the code IsNFCTag looks for); text that is not a number looks up 0.
+			int index;
+			int.TryParse(value, out index);
 
 			// A code missing from the table yields "unknown" rather than throwing.
 			string value2 = MyTagTyp.ContainsKey(index) ? MyTagTyp[index] : "unknown";
