@@ -420,6 +420,7 @@ namespace TorviTec
 			this.InfoBox.ContextMenuStrip = this.contextMenuStrip1;
 			this.InfoBox.Dock = System.Windows.Forms.DockStyle.Fill;
 			this.InfoBox.HorizontalScrollbar = true;
+			this.InfoBox.IntegralHeight = false;
 			// 
 			// contextMenuStrip1
 			// 
@@ -479,6 +480,7 @@ namespace TorviTec
 			// 
 			this.InfoBox2.Dock = System.Windows.Forms.DockStyle.Fill;
 			this.InfoBox2.HorizontalScrollbar = true;
+			this.InfoBox2.IntegralHeight = false;
 			// 
 			// exBarGroupEcho
 			// 
