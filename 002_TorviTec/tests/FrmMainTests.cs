@@ -102,6 +102,19 @@ namespace TorviTec.Tests
         }
 
         [Fact]
+        public void RecheckCountsAReplyLeftWithoutItsLineEnd()
+        {
+            // A reply with no line end yet is left for RTimer, which counts it and takes no line.
+            frm.GetType().GetField("scanline", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).SetValue(frm, "[SNR]:TLB-30 V1.06");
+
+            frm.MyDataReceivedCOM(null, EventArgs.Empty);
+            Pump(800);
+
+            Assert.Equal("1", Get<StatusStrip>("statusStrip1").Items[4].Text);
+            Assert.Equal("Version", Get<LabelX>("lbVersion").Text);
+        }
+
+        [Fact]
         public void PortValueIsThePartBeforeTheBarAndSelectsItsEntry()
         {
             Assert.Equal("COM3", Call(frm, "GetPortValue", "COM3|USB Serial Port"));
