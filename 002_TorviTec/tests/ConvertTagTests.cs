@@ -46,6 +46,16 @@ namespace TorviTec.Tests
             Assert.Equal(blocks, string.Join(" ", convert.Block_1, convert.Block_2, convert.Block_3, convert.Block_4, convert.Block_5));
         }
 
+        [Fact]
+        public void ReversedISOBlocksKeepTheirLeadingZeros()
+        {
+            // National 69 leaves the low four bits of block 4 zero, so reversed it starts with 0.
+            var convert = new TConvertTagDRADELOR { NationalCode = 69, CountryCode = 276, DataBlock = 1, ReservedCode = 0, Animal = 1, TagConvert = "EM4305ToISO" };
+            convert.Active = true;
+
+            Assert.Equal("0C5E0203", convert.Block_4);
+        }
+
         [Theory]
         [InlineData("80014500000003E7", false)]
         [InlineData("E7C0000000A28001", true)]

@@ -911,7 +911,7 @@ namespace ConvertTagLib
             zbin = zbin + zdata;
 
             zbin1 = GetInverted(zbin);
-            zback = BinToHexPDA(zbin1);
+            zback = BinToHexPDA(zbin1).PadLeft(8, '0');
 
             return zback;
         }
