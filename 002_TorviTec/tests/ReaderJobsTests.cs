@@ -129,10 +129,14 @@ namespace TorviTec.Tests
             Assert.Equal(tag, Lines().Last());
         }
 
-        [Fact]
-        public void ReadNfcGivesTheUrlOfItsUriRecord()
+        [Theory]
+        [InlineData("04A1B2C3D4E5F6")]
+        // A 55 in the serial number, or across two of its bytes (05 5A), is not the record type.
+        [InlineData("04A155C3D4E5F6")]
+        [InlineData("04A1B2055AE5F6")]
+        public void ReadNfcGivesTheUrlOfItsUriRecord(string uid)
         {
-            Reader("COM3", NfcTag + " https://example.org/pen");
+            Reader("COM3", "42 " + uid + " https://example.org/pen");
             Connect("COM3");
 
             Click("btReadNFC");

@@ -337,7 +337,10 @@ namespace TorviTec
                         return;
                     }
                     //Find index of UIR identifier 55
-                    IsURI = ReceiveDataHEX.IndexOf("55");
+                    // It is a whole byte after blocks 00 to 03 (serial number, lock, capability).
+                    IsURI = ReceiveDataHEX.IndexOf("55", 32);
+                    while (IsURI % 2 == 1)
+                        IsURI = ReceiveDataHEX.IndexOf("55", IsURI + 1);
                     if (IsURI == -1)
                     {
                         SetNFCReadData("No NFC Tag found", false);
@@ -360,9 +363,14 @@ namespace TorviTec
                         // Length counts bytes, so it is doubled to get hex characters.
                         NDEF_Data = ReceiveDataHEX.Substring(IsURI + 2, Length * 2);
                     }
+                    else
+                    {
+                        SetNFCReadData("No NFC Tag found", false);
+                        return;
+                    }
 
                     URI_Key = NDEF_Data.Substring(0, 2);
-                    URI_Code = URI_Identifier_Code[URI_Key];
+                    URI_Code = GetURI(URI_Key);
 
                     NDEF_ASCII = HexToASCII(NDEF_Data.Substring(2));
                     NFCMessage = URI_Code + NDEF_ASCII;
