@@ -115,6 +115,18 @@ namespace TorviTec.Tests
         }
 
         [Fact]
+        public void ALineCutAfterTwoWholeOnesWaitsForItsEnd()
+        {
+            var scanline = frm.GetType().GetField("scanline", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+            scanline.SetValue(frm, "[TAG]:1\r[TAG]:2\r[TAG]:3");
+            frm.MyDataReceivedCOM(null, EventArgs.Empty);
+            scanline.SetValue(frm, scanline.GetValue(frm) + "4\r");
+            frm.MyDataReceivedCOM(null, EventArgs.Empty);
+
+            Assert.Equal(new[] { "[TAG]:1", "[TAG]:2", "[TAG]:34" }, Lines());
+        }
+
+        [Fact]
         public void PortValueIsThePartBeforeTheBarAndSelectsItsEntry()
         {
             Assert.Equal("COM3", Call(frm, "GetPortValue", "COM3|USB Serial Port"));

@@ -69,6 +69,7 @@ namespace TorviTec
             if (!SerialPort1.IsOpen)
             {
                 MessageBox.Show("Please connect first.");
+                return;
             }
             // The button's Tag chooses the command: 1 to 10 map to the cases below.
             int Index = Convert.ToInt32((sender as DevComponents.DotNetBar.ButtonX).Tag);
@@ -407,10 +408,11 @@ namespace TorviTec
 
         private void SerialPort1_DataReceived(object sender, System.IO.Ports.SerialDataReceivedEventArgs e)
         {
-            // Runs on the serial port's worker thread. Only the text is appended here; parsing is
-            // sent to the UI thread with BeginInvoke so that controls are touched only there.
-            scanline += (sender as System.IO.Ports.SerialPort).ReadExisting();
-            this.BeginInvoke(new EventHandler(MyDataReceivedCOM));
+            // Runs on the serial port's worker thread. Only the text is read here; appending and
+            // parsing are sent to the UI thread with BeginInvoke, so that scanline and the
+            // controls are touched only there.
+            string received = (sender as System.IO.Ports.SerialPort).ReadExisting();
+            this.BeginInvoke(new Action(() => { scanline += received; MyDataReceivedCOM(sender, EventArgs.Empty); }));
         }
 
         public void MyDataReceivedCOM_Test(object sender, System.EventArgs e)
@@ -441,8 +443,9 @@ namespace TorviTec
 
         /// <summary>
         /// Parses what the port has buffered. "A\rB\r" splits into three parts, so both lines go to
-        /// ComRec and the buffer is cleared. "A\r" or "A\rB" split into two parts, so only "A" is
-        /// taken and anything after the first CR stays in scanline for the next call.
+        /// ComRec and the buffer is cleared; of "A\rB\rC" the part "C" after the last CR stays.
+        /// "A\r" or "A\rB" split into two parts, so only "A" is taken and anything after the
+        /// first CR stays in scanline for the next call.
         /// </summary>
         public void MyDataReceivedCOM(object sender, System.EventArgs e)
         {
@@ -457,12 +460,12 @@ namespace TorviTec
                 string[] s = scanline.Split('\r');
                 if (s.Length > 2)
                 {
-                    for (int u = 0; u < s.Length; u++)
+                    scanline = s[s.Length - 1];
+                    for (int u = 0; u < s.Length - 1; u++)
                     {
                         if (s[u] != "")
                         {
                             ComRec(s[u]);
-                            scanline = "";
                         }
                     }
                 }

@@ -362,22 +362,27 @@ namespace TorviTec
 			System.IO.StreamReader sr = new System.IO.StreamReader(fs);
 			sr.BaseStream.Seek(0, System.IO.SeekOrigin.Begin);
 
-			while (!(sr.EndOfStream))
+			try
 			{
-				value1 = sr.ReadLine();
-
-				intPos = value1.IndexOf("=");
-
-				if (intPos >= 0)
+				while (!(sr.EndOfStream))
 				{
-					value2 = value1.Substring(0, intPos);
-					value3 = value1.Substring(intPos + 1).Trim();
-					MyTagListe.Add(Convert.ToInt32(value2), value3);
+					value1 = sr.ReadLine();
+
+					intPos = value1.IndexOf("=");
+
+					if (intPos >= 0)
+					{
+						value2 = value1.Substring(0, intPos);
+						value3 = value1.Substring(intPos + 1).Trim();
+						MyTagListe.Add(Convert.ToInt32(value2), value3);
+					}
 				}
 			}
-
-			sr.Close();
-			fs.Close();
+			finally
+			{
+				sr.Close();
+				fs.Close();
+			}
 		}
 
 		private void frmMain_FormClosed(object sender, FormClosedEventArgs e)
