@@ -199,7 +199,7 @@ Partial Class frmMain
         '
         'SFileDialog1
         '
-        Me.SFileDialog1.Filter = """txt files (*.txt)|*.txt|All files (*.*)|*.*"""
+        Me.SFileDialog1.Filter = "txt files (*.txt)|*.txt|All files (*.*)|*.*"
         '
         'label4
         '
@@ -278,7 +278,7 @@ Partial Class frmMain
         '
         Me.OFileDialog1.DefaultExt = "Command.txt"
         Me.OFileDialog1.FileName = "OFileDialog1"
-        Me.OFileDialog1.Filter = """txt files (*.txt)|*.txt|All files (*.*)|*.*"""
+        Me.OFileDialog1.Filter = "txt files (*.txt)|*.txt|All files (*.*)|*.*"
         '
         'lbCounterN
         '

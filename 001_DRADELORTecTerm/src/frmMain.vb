@@ -14,8 +14,8 @@ Public Class frmMain
     Dim SaveFileDir As String = String.Empty
 
     ''' <summary>
-    ''' Runs on the UI thread through Invoke. RXToolStrip shows the length of the collected text.
-    ''' RXCount counts calls, not lines.
+    ''' Runs on the UI thread through BeginInvoke. RXToolStrip shows the length of the collected
+    ''' text. RXCount counts calls, not lines.
     ''' </summary>
     Public Sub MyDataReceivedCOM(ByVal sender As Object, ByVal e As EventArgs)
 
@@ -444,24 +444,34 @@ Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Runs on a serial port worker thread. Text piles up in scanline until a CR arrives. Then
-    ''' every CR is removed and the text is handed to the UI thread. For example, "A\rB\r" reaches
-    ''' MyDataReceivedCOM as the single entry "AB".
+    ''' Runs on a serial port worker thread, which only reads the text and hands it to the UI
+    ''' thread. There it piles up in scanline until a CR arrives. Then every CR is removed and
+    ''' MyDataReceivedCOM takes the text. For example, "A\rB\r" reaches MyDataReceivedCOM as the
+    ''' single entry "AB".
     ''' </summary>
     Private Sub SerialPort1_DataReceived(ByVal sender As Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) Handles SerialPort1.DataReceived
 
-        scanline += SerialPort1.ReadExisting()
+        Dim received As String = SerialPort1.ReadExisting()
 
-        If (scanline.IndexOf(ControlChars.Cr) >= 0) Then
+        Try
+            ' BeginInvoke does not wait for the UI thread, which may be closing the port or the form.
+            Me.BeginInvoke(New Action(
+                Sub()
+                    scanline += received
 
-            scanline = scanline.Replace(vbCr, "")
+                    If (scanline.IndexOf(ControlChars.Cr) >= 0) Then
 
-            If (Not scanline.Length <= 0) Then
-                ' Invoke blocks this thread until MyDataReceivedCOM has finished on the UI thread.
-                Me.Invoke(New EventHandler(AddressOf MyDataReceivedCOM))
-            End If
+                        scanline = scanline.Replace(vbCr, "")
 
-        End If
+                        If (Not scanline.Length <= 0) Then
+                            MyDataReceivedCOM(Me, EventArgs.Empty)
+                        End If
+
+                    End If
+                End Sub))
+        Catch ex As InvalidOperationException
+            ' The form is already gone: nothing is left to show the text.
+        End Try
 
     End Sub
 
