@@ -358,7 +358,7 @@ namespace ConvertTagLib
                      zback = CalcHitagMueToISO();
                     break;
                 case "EM4305ToISO":
-                    zback = CalcEMM43005ToISO();
+                    zback = CalcEM4305ToISO();
                     break;
             }
             return zback;
@@ -530,10 +530,10 @@ namespace ConvertTagLib
             for (int i = 0; i <= 9; i++)
             {
                 // Each character is one hex digit, and its 4 bits are kept most significant first.
-                String ziku = UniqueNr[i].ToString();
-                int zviku = HexToInt(ziku);
-                String zbinik = IntToBin(zviku, 16);
-                zbit[0, i] = zbinik.Substring(12, 4);
+                String zdigit = UniqueNr[i].ToString();
+                int zdigitValue = HexToInt(zdigit);
+                String zdigitBin = IntToBin(zdigitValue, 16);
+                zbit[0, i] = zdigitBin.Substring(12, 4);
 
                 zbin = (zbit[0, i]);
                 z = 0;
@@ -842,7 +842,7 @@ namespace ConvertTagLib
         /// Builds the Hitag ISO blocks, then bit-reverses each 32-bit block. CalcHitagToISO fills
         /// all five blocks first, which the reversal needs.
         /// </summary>
-        private int CalcEMM43005ToISO()
+        private int CalcEM4305ToISO()
         {
             int zerror = 0;
 
@@ -862,7 +862,7 @@ namespace ConvertTagLib
         }
 
         /// <summary>
-        /// Same steps as CalcEMM43005ToISO, with the same fixed Block_1.
+        /// Same steps as CalcEM4305ToISO, with the same fixed Block_1.
         /// </summary>
         private int CalcHitagMueToISO()
         {
@@ -1374,10 +1374,10 @@ namespace ConvertTagLib
 
             for (int i = 0; i <= 9; i++)
             {
-                String ziku = UniqueNr[i].ToString();
-                int zviku = HexToInt(ziku);
-                String zbinik = IntToBin(zviku, 16);
-                zbit[0, i] = zbinik.Substring(12, 4);
+                String zdigit = UniqueNr[i].ToString();
+                int zdigitValue = HexToInt(zdigit);
+                String zdigitBin = IntToBin(zdigitValue, 16);
+                zbit[0, i] = zdigitBin.Substring(12, 4);
 
                 zbin = (zbit[0, i]);
                 z = 0;
@@ -1622,10 +1622,10 @@ namespace ConvertTagLib
 
             for (int i = 0; i <= 9; i++)
             {
-                String ziku = UniqueNr[i].ToString();
-                int zviku = HexToInt(ziku);
-                String zbinik = IntToBin(zviku, 16);
-                zbit[0, i] = zbinik.Substring(12, 4);
+                String zdigit = UniqueNr[i].ToString();
+                int zdigitValue = HexToInt(zdigit);
+                String zdigitBin = IntToBin(zdigitValue, 16);
+                zbit[0, i] = zdigitBin.Substring(12, 4);
 
                 zbin = (zbit[0, i]);
                 z = 0;

@@ -41,7 +41,7 @@ namespace TorviTec
         private string URI_Code { get; set; }
         private string URI_Key { get; set; }
 
-        private int IsURI { get; set; }
+        private int URI_Pos { get; set; }
 
         public string WriteNDEF_Message { get; set; }
         public string WriteURI_Key { get; set; }
@@ -330,18 +330,18 @@ namespace TorviTec
                 else
                 {
                     // A URI record needs the type byte 55 in hex and a "U" in the ASCII view.
-                    bool IsUIR = (ReceiveDataHEX.Contains("55") && ReceiveDataASCII.Contains("U"));
-                    if (!IsUIR)
+                    bool IsURI = (ReceiveDataHEX.Contains("55") && ReceiveDataASCII.Contains("U"));
+                    if (!IsURI)
                     {
                         SetNFCReadData("No NFC Tag found", false);
                         return;
                     }
                     //Find index of UIR identifier 55
                     // It is a whole byte after blocks 00 to 03 (serial number, lock, capability).
-                    IsURI = ReceiveDataHEX.IndexOf("55", 32);
-                    while (IsURI % 2 == 1)
-                        IsURI = ReceiveDataHEX.IndexOf("55", IsURI + 1);
-                    if (IsURI == -1)
+                    URI_Pos = ReceiveDataHEX.IndexOf("55", 32);
+                    while (URI_Pos % 2 == 1)
+                        URI_Pos = ReceiveDataHEX.IndexOf("55", URI_Pos + 1);
+                    if (URI_Pos == -1)
                     {
                         SetNFCReadData("No NFC Tag found", false);
                         return;
@@ -356,12 +356,12 @@ namespace TorviTec
                     CheckNFCBlockData();
 
                     //Get n-length of NDEF data of the following URI
-                    NDEF_Length = ReceiveDataHEX.Substring(IsURI - 2, 2);
+                    NDEF_Length = ReceiveDataHEX.Substring(URI_Pos - 2, 2);
                     Length = HexToInt(NDEF_Length);
                     if (Length > 0)
                     {
                         // Length counts bytes, so it is doubled to get hex characters.
-                        NDEF_Data = ReceiveDataHEX.Substring(IsURI + 2, Length * 2);
+                        NDEF_Data = ReceiveDataHEX.Substring(URI_Pos + 2, Length * 2);
                     }
                     else
                     {

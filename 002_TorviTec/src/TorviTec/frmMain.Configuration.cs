@@ -15,8 +15,8 @@ namespace TorviTec
         /// <summary>
         /// Sends each ';'-separated part of the command box in order, so "cr 08;cr 09" sends two
         /// commands. Empty text still sends one empty command. In continuous mode the whole list is
-        /// repeated every 100 ms until the box is unchecked. SC(1) is skipped in that mode, but
-        /// SC(0) always runs at the end.
+        /// repeated every 100 ms until the box is unchecked. SetCursor(1) is skipped in that mode,
+        /// but SetCursor(0) always runs at the end.
         /// </summary>
         private void btLowLevelCommand_Click(object sender, EventArgs e)
         {
@@ -28,7 +28,7 @@ namespace TorviTec
                 do
                 {
                     if (!cbContiLowLevel.Checked)
-                        SC(1);
+                        SetCursor(1);
 
                     InfoCommand = 2;
 
@@ -53,7 +53,7 @@ namespace TorviTec
             }
             finally
             {
-                SC(0);
+                SetCursor(0);
             }
         }
 
@@ -183,9 +183,6 @@ namespace TorviTec
         /// </summary>
         private void btSetTagInfo_Click(object sender, EventArgs e)
         {
-            bool statCheck = false;
-            string statText = "aaa";
-
             InfoCommand = 2;
 
             InfoAddEx(btSetTagInfo.Text, InfoCommand);
@@ -742,7 +739,7 @@ namespace TorviTec
                     EnableButtonEx(false);
                     cbConti.Checked = false;
 
-                    SC(1);
+                    SetCursor(1);
 
                     // MultiPenCommand is set before each send so it names the step in progress
                     // when the reply arrives.
@@ -775,9 +772,9 @@ namespace TorviTec
                 }
                 finally
                 {
-                    // Buttons are re-enabled and SC(0) runs even if a send throws.
+                    // Buttons are re-enabled and SetCursor(0) runs even if a send throws.
                     EnableButtonEx(true);
-                    SC(0);
+                    SetCursor(0);
                 }
             }
         }

@@ -102,7 +102,7 @@ namespace TorviTec
 			this.toolStripStatusLabel2 = new System.Windows.Forms.ToolStripStatusLabel();
 			this.toolStripStatusLabel3 = new System.Windows.Forms.ToolStripStatusLabel();
 			this.toolStripStatusLabel4 = new System.Windows.Forms.ToolStripStatusLabel();
-			this.txtJalnenix = new System.Windows.Forms.ToolStripStatusLabel();
+			this.txtRecheckCount = new System.Windows.Forms.ToolStripStatusLabel();
 			this.SuspendLayout();
 			// 
 			// timer1
@@ -719,7 +719,7 @@ namespace TorviTec
 				this.toolStripStatusLabel2,
 				this.toolStripStatusLabel3,
 				this.toolStripStatusLabel4,
-				this.txtJalnenix,
+				this.txtRecheckCount,
 			});
 			// 
 			// toolStripStatusLabel1
@@ -738,9 +738,9 @@ namespace TorviTec
 			// 
 			this.toolStripStatusLabel4.Text = "";
 			// 
-			// txtJalnenix
+			// txtRecheckCount
 			// 
-			this.txtJalnenix.Text = "0";
+			this.txtRecheckCount.Text = "0";
 			// 
 			// frmMain
 			// 

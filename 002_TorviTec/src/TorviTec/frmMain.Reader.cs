@@ -44,7 +44,7 @@ namespace TorviTec
         /// <summary>
         /// 0 restores the normal cursor and 1 shows the wait cursor. Other values change nothing.
         /// </summary>
-        public void SC(int Index)
+        public void SetCursor(int Index)
         {
             if (Index == 0)
             {
@@ -91,7 +91,7 @@ namespace TorviTec
                         case 1:
                             {
                                 MultiPenCommand = "td";
-                                SC(1);
+                                SetCursor(1);
                                 EnableButtonEx(false);
                                 SendFString_COM("td", false, 0, true);
                             }
@@ -118,7 +118,7 @@ namespace TorviTec
                                 // left untouched.
                                 if (MessageBox.Show("Do you want to erase the Transponder-List ?", "Erase Memory", MessageBoxButtons.YesNo) == System.Windows.Forms.DialogResult.Yes)
                                 {
-                                    SC(1);
+                                    SetCursor(1);
                                     SendFString_COM("me", false, 0, true);
                                 }
 
@@ -130,7 +130,7 @@ namespace TorviTec
                                 MultiPenCommand = "ms";
                                 EnableButtonEx(false);
                                 cbConti.Checked = false;
-                                SC(1);
+                                SetCursor(1);
                                 SendFString_COM("ms", false, 0, true);
                             }
                             break;
@@ -140,7 +140,7 @@ namespace TorviTec
                                 MultiPenCommand = "sv";
                                 EnableButtonEx(false);
                                 cbConti.Checked = false;
-                                SC(1);
+                                SetCursor(1);
                                 SendFString_COM("sv", false, 0, true);
                             }
                             break;
@@ -150,7 +150,7 @@ namespace TorviTec
                                 MultiPenCommand = "st";
                                 EnableButtonEx(false);
                                 cbConti.Checked = false;
-                                SC(1);
+                                SetCursor(1);
                                 SendFString_COM("st " + GetTimeStr(), false, 0, true);
                             }
                             break;
@@ -160,7 +160,7 @@ namespace TorviTec
                                 MultiPenCommand = "sd";
                                 EnableButtonEx(false);
                                 cbConti.Checked = false;
-                                SC(1);
+                                SetCursor(1);
                                 SendFString_COM("sd " + GetDateStr(), false, 0, true);
                             }
                             break;
@@ -170,7 +170,7 @@ namespace TorviTec
                                 MultiPenCommand = "mr";
                                 EnableButtonEx(false);
                                 cbConti.Checked = false;
-                                SC(1);
+                                SetCursor(1);
                                 SendFString_COM("mr", false, 0, true);
                             }
                             break;
@@ -180,7 +180,7 @@ namespace TorviTec
                             IsSound = false;
                             EnableButtonEx(false);
                             cbConti.Checked = false;
-                            SC(1);
+                            SetCursor(1);
                             MultiPenCommand = "nfc1";
                             // "td" is sent first so that the tag ID is in TagString before
                             // deciding whether to read an NDEF message.
@@ -216,7 +216,7 @@ namespace TorviTec
                             IsSound = false;
                             EnableButtonEx(false);
                             cbConti.Checked = false;
-                            SC(1);
+                            SetCursor(1);
                             MultiPenCommand = "nfc1";
                             SendFString_COM("td", false, 0, true);  //get first if NFC
 
@@ -252,7 +252,7 @@ namespace TorviTec
             finally
             {
                 EnableButtonEx(true);
-                SC(0);
+                SetCursor(0);
             }
         }
         
@@ -572,7 +572,7 @@ namespace TorviTec
                         if (RecBuff.Contains("[C03]:"))
                         {
                             string s = RecBuff.Substring(RecBuff.IndexOf(":") + 1);
-                            SetDispalyCheckBits(s);
+                            SetDisplayCheckBits(s);
                         }
 
                     }
@@ -817,8 +817,8 @@ namespace TorviTec
             if (!string.IsNullOrEmpty(scanline))
             {
                 CheckReceiveDataExtra();
-                Jalnenix++;
-                txtJalnenix.Text = Jalnenix.ToString();
+                RecheckCount++;
+                txtRecheckCount.Text = RecheckCount.ToString();
             }
         }
 
@@ -942,10 +942,10 @@ namespace TorviTec
                             string btAddressString = ss2[0];
 
                             System.Text.RegularExpressions.Match comPort = reg.Match(deviceName);
-                            string aaa = "";
+                            string portName = "";
                             if (comPort.Success)
                             {
-                                aaa = comPort.Groups[1].ToString();
+                                portName = comPort.Groups[1].ToString();
                             }
 
 
@@ -958,7 +958,7 @@ namespace TorviTec
                                 // like "COM5|Name 'RNI-SPP' ", or start with "|" when no COMn
                                 // appears in the device name.
                                 if (!string.IsNullOrEmpty(sName))
-                                    ports.Add(aaa + "|" + sName + " 'RNI-SPP' ");
+                                    ports.Add(portName + "|" + sName + " 'RNI-SPP' ");
                             }
                         }
                     }
@@ -1132,7 +1132,7 @@ namespace TorviTec
 
         }
 
-        private void SetDispalyCheckBits(string value)
+        private void SetDisplayCheckBits(string value)
         {
             // A reply the parser cannot read gives 0, and all four boxes end up cleared.
             int i = HexToInt(value);

@@ -38,7 +38,7 @@ namespace TorviTec
 
 		int BlockAnzahl = 0;
 		int TagCount = 0;
-		int Jalnenix = 0;
+		int RecheckCount = 0;
 		int InfoCommand = 1;
 
 		Boolean IsSonder = false;
@@ -135,7 +135,7 @@ namespace TorviTec
 		private System.Windows.Forms.Timer tmpTimer;
 		private System.Windows.Forms.Button button1;
 		private System.Windows.Forms.Timer RTimer;
-		private System.Windows.Forms.ToolStripStatusLabel txtJalnenix;
+		private System.Windows.Forms.ToolStripStatusLabel txtRecheckCount;
 		private DevComponents.DotNetBar.CheckBoxItem cbShowExtra;
 		private System.Windows.Forms.ComboBox cbComportBox;
 		private DevComponents.DotNetBar.ButtonX btSetConfiguration;
@@ -731,11 +731,11 @@ namespace TorviTec
 		{
 			// Only direct children of the form are visited. Buttons inside panels are not
 			// affected.
-			foreach (Control zeiching in this.Controls)
+			foreach (Control control in this.Controls)
 			{
-				if (zeiching is System.Windows.Forms.Button)
+				if (control is System.Windows.Forms.Button)
 				{
-					zeiching.Enabled = active;
+					control.Enabled = active;
 				}
 			}
 
@@ -940,7 +940,7 @@ namespace TorviTec
 		{
 			try
 			{
-				SC(1);
+				SetCursor(1);
 
 				// The mode flags are reset on every change. IsSonder becomes true only after the
 				// version query on a successful open.
@@ -1025,7 +1025,7 @@ namespace TorviTec
 			}
 			finally
 			{
-				SC(0);
+				SetCursor(0);
 			}
 		}
 
