@@ -214,7 +214,6 @@ namespace TorviTec
         /// </summary>
         public string ASCIIToHex(string Input)
         {
-            string Output = string.Empty;
             StringBuilder Sb = new StringBuilder();
 
             foreach (char S in Input)
@@ -222,8 +221,7 @@ namespace TorviTec
                 Sb.Append(Convert.ToInt32(S).ToString("X2"));
             }
 
-            Output = Sb.ToString();
-            return Output;
+            return Sb.ToString();
         }
 
         /// <summary>
@@ -231,16 +229,14 @@ namespace TorviTec
         /// </summary>
         public string HexToASCII(string Input)
         {
-            string Output = string.Empty;
             StringBuilder Sb = new StringBuilder();
 
             for (int i = 0; i <= Input.Length - 2; i += 2)
             {
-                Sb.Append(Convert.ToChar(Convert.ToByte(Input.Substring(i, 2), 16))).ToString();
+                Sb.Append(Convert.ToChar(Convert.ToByte(Input.Substring(i, 2), 16)));
             }
 
-            Output = Sb.ToString();
-            return Output;
+            return Sb.ToString();
         }
         private void SetInputData(string value)
         {
@@ -252,25 +248,25 @@ namespace TorviTec
         /// </summary>
         private void CheckNFCBlockData()
         {
-            UID0 = BlockData["B00"].Substring(0, 2).ToString();
-            UID1 = BlockData["B00"].Substring(2, 2).ToString();
-            UID2 = BlockData["B00"].Substring(4, 2).ToString();
-            BCC0 = BlockData["B00"].Substring(6, 2).ToString();
+            UID0 = BlockData["B00"].Substring(0, 2);
+            UID1 = BlockData["B00"].Substring(2, 2);
+            UID2 = BlockData["B00"].Substring(4, 2);
+            BCC0 = BlockData["B00"].Substring(6, 2);
 
-            UID3 = BlockData["B01"].Substring(0, 2).ToString();
-            UID4 = BlockData["B01"].Substring(2, 2).ToString();
-            UID5 = BlockData["B01"].Substring(4, 2).ToString();
-            UID6 = BlockData["B01"].Substring(6, 2).ToString();
+            UID3 = BlockData["B01"].Substring(0, 2);
+            UID4 = BlockData["B01"].Substring(2, 2);
+            UID5 = BlockData["B01"].Substring(4, 2);
+            UID6 = BlockData["B01"].Substring(6, 2);
 
-            BCC1 = BlockData["B02"].Substring(0, 2).ToString();
-            INTN = BlockData["B02"].Substring(2, 2).ToString();
-            LOCK0 = BlockData["B02"].Substring(4, 2).ToString();
-            LOCK1 = BlockData["B02"].Substring(6, 2).ToString();
+            BCC1 = BlockData["B02"].Substring(0, 2);
+            INTN = BlockData["B02"].Substring(2, 2);
+            LOCK0 = BlockData["B02"].Substring(4, 2);
+            LOCK1 = BlockData["B02"].Substring(6, 2);
 
-            OPT0 = BlockData["B03"].Substring(0, 2).ToString();
-            OPT1 = BlockData["B03"].Substring(2, 2).ToString();
-            OPT2 = BlockData["B03"].Substring(4, 2).ToString();
-            OPT3 = BlockData["B03"].Substring(6, 2).ToString();
+            OPT0 = BlockData["B03"].Substring(0, 2);
+            OPT1 = BlockData["B03"].Substring(2, 2);
+            OPT2 = BlockData["B03"].Substring(4, 2);
+            OPT3 = BlockData["B03"].Substring(6, 2);
         }
 
         private void CheckNFCData()
@@ -330,7 +326,7 @@ namespace TorviTec
                 else
                 {
                     // A URI record needs the type byte 55 in hex and a "U" in the ASCII view.
-                    bool IsURI = (ReceiveDataHEX.Contains("55") && ReceiveDataASCII.Contains("U"));
+                    bool IsURI = ReceiveDataHEX.Contains("55") && ReceiveDataASCII.Contains("U");
                     if (!IsURI)
                     {
                         SetNFCReadData("No NFC Tag found", false);

@@ -20,9 +20,7 @@ namespace TorviTec
         /// </summary>
         private void btLowLevelCommand_Click(object sender, EventArgs e)
         {
-            int Pos;
             string Sendtext = txtCommand.Text;
-            string str = string.Empty;
             try
             {
                 do
@@ -32,9 +30,7 @@ namespace TorviTec
 
                     InfoCommand = 2;
 
-                    Pos = Sendtext.IndexOf(";");
-
-                    string[] value1 = Sendtext.Split(new char[1] { ';' });
+                    string[] value1 = Sendtext.Split(';');
 
                     foreach (string item in value1)
                     {
@@ -108,71 +104,42 @@ namespace TorviTec
         /// </summary>
         private bool SendUID(string Block)
         {   // 80
-            bool boolCheck = false;
-
             InfoAdd2("> cw " + Block + ",80");
-
-            boolCheck = SendFString_COM("cw " + Block + ",80", true, 100, true);
-
-            return boolCheck;
+            return SendFString_COM("cw " + Block + ",80", true, 100, true);
         }
 
         private bool SendTime(string Block)
         {   // 82
-            bool boolCheck = false;
-
             InfoAdd2("> cw " + Block + ",82");
-            boolCheck = SendFString_COM("cw " + Block + ",82", true, 100, true);
-
-            return boolCheck;
+            return SendFString_COM("cw " + Block + ",82", true, 100, true);
         }
 
         private bool SendDate(string Block)
         {   // 83
-            bool boolCheck = false;
-
             InfoAdd2("> cw " + Block + ",83");
-            boolCheck = SendFString_COM("cw " + Block + ",83", true, 100, true);
-
-            return boolCheck;
+            return SendFString_COM("cw " + Block + ",83", true, 100, true);
         }
 
         private bool SendTyp(string Block)
         {   // 81
-            bool boolCheck = false;
-
             InfoAdd2("> cw " + Block + ",81");
-            boolCheck = SendFString_COM("cw " + Block + ",81", true, 100, true);
-
-            return boolCheck;
+            return SendFString_COM("cw " + Block + ",81", true, 100, true);
         }
 
         private bool SendStrich(string Block)
         {   // 2D
-            bool boolCheck = false;
-
             InfoAdd2("> cw " + Block + ",2D");
-            boolCheck = SendFString_COM("cw " + Block + ",2D", true, 100, true);
-
-            return boolCheck;
+            return SendFString_COM("cw " + Block + ",2D", true, 100, true);
         }
         private bool SendENTER(string Block)
         {   // 0D
-            bool boolCheck = false;
-
             InfoAdd2("> cw " + Block + ",0D");
-            boolCheck = SendFString_COM("cw " + Block + ",0D", true, 100, true);
-
-            return boolCheck;
+            return SendFString_COM("cw " + Block + ",0D", true, 100, true);
         }
         private bool SendEnde(string Block)
         {   // 00
-            bool boolCheck = false;
-
             InfoAdd2("> cw " + Block + ",00");
-            boolCheck = SendFString_COM("cw " + Block + ",00", true, 100, true);
-
-            return boolCheck;
+            return SendFString_COM("cw " + Block + ",00", true, 100, true);
         }
 
         /// <summary>
@@ -352,8 +319,8 @@ namespace TorviTec
 
             foreach (var item in aD)
             {
-                InfoAddEx(item.Key.Key.ToString() + " " + item.Key.Value.ToString() + " "
-                    + myNFCTag.HexToASCII(item.Key.Value.ToString()), 1);
+                InfoAddEx(item.Key.Key + " " + item.Key.Value + " "
+                    + myNFCTag.HexToASCII(item.Key.Value), 1);
             }
         }
 

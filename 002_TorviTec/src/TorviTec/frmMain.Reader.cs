@@ -243,7 +243,7 @@ namespace TorviTec
 
                     if (cbConti.Checked)
                     {
-                        Delay(Convert.ToInt32(100));
+                        Delay(100);
                     }
 
                 } while (cbConti.Checked);
@@ -481,7 +481,6 @@ namespace TorviTec
                             break;
                         string packet = scanline.Substring(0, N);
                         scanline = scanline.Remove(0, N + 1);
-                        packet.TrimEnd('\r');
                         if (!string.IsNullOrEmpty(packet))
                         {
                             ComRec(packet);
@@ -742,18 +741,13 @@ namespace TorviTec
 
         internal void PlayAudio()
         {
-            string s2 = "";
-            bool b = false;
             if (cbSound.Checked)
             {
                 try
                 {
-                    s2 = AppDir + "\\Laser.wav";
-
                     // SND_ASYNC returns at once, so reading continues while the sound plays.
                     // Failures are logged to the info list.
-                    b = frmMain.PlaySound(s2, (System.IntPtr)0, frmMain.PlaySoundFlags.SND_ASYNC);
-
+                    PlaySound(AppDir + "\\Laser.wav", IntPtr.Zero, PlaySoundFlags.SND_ASYNC);
                 }
                 catch (System.Exception ex)
                 {
@@ -769,7 +763,6 @@ namespace TorviTec
             string buff = string.Empty;
             bool bb = false;
             int u = 0;
-            int bbLen = 0;
             int dispLen = 0;
             // The start block comes from a decimal string and is written back with "D2", so "4"
             // gives "04".
@@ -788,7 +781,6 @@ namespace TorviTec
                 dispLen = tmpNFCCommand.Length / 8;
                 for (int z = 1; z <= dispLen; z++)
                 {
-                    bbLen += 1;
                     buff = tmpNFCCommand.Substring(u, 8);
                     u += 8;
                     InfoAdd1("tw " + (BNr + z - 1).ToString("D2") + " 01 " + buff);
@@ -855,14 +847,14 @@ namespace TorviTec
             MyComText = string.Empty;
             for (int u = 0; u <= ll.Count - 1; u++)
             {
-                bool b = CheckSPP(ll[u].ToString().Trim());
+                bool b = CheckSPP(ll[u].Trim());
                 if (b)
                 {
-                    MyComText += ll[u].ToString() + "'SPP'\r";
+                    MyComText += ll[u] + "'SPP'\r";
                 }
                 else
                 {
-                    MyComText += ll[u].ToString() + "\r";
+                    MyComText += ll[u] + "\r";
                 }
             }
 
@@ -936,7 +928,7 @@ namespace TorviTec
 
                         // The fifth "&" field of the DeviceID holds the Bluetooth address before
                         // its first "_". Fewer than five fields means the entry is skipped.
-                        if (ss.Length >= 4 + 1)
+                        if (ss.Length >= 5)
                         {
                             string[] ss2 = ss[4].Split('_');
                             string btAddressString = ss2[0];
@@ -1075,10 +1067,7 @@ namespace TorviTec
         /// </summary>
         public string IntToBin(int Input, int OutputLength)
         {
-            string result = string.Empty;
-            result = Convert.ToString(Input, 2);
-            result = result.PadLeft(OutputLength, '0');
-            return result;
+            return Convert.ToString(Input, 2).PadLeft(OutputLength, '0');
         }
 
         public int BinToInt(string bin)
@@ -1115,7 +1104,6 @@ namespace TorviTec
 
         private string CheckDisplayBits()
         {
-            string result = "00";
             string b1 = (cbDisplay.Checked ? 1 : 0).ToString();
             string b2 = (cbFont.Checked ? 1 : 0).ToString();
             string b3 = (cbDisplayOffReading.Checked ? 1 : 0).ToString();
@@ -1123,8 +1111,7 @@ namespace TorviTec
             // cbDisplay is the lowest bit and cbDisplayHex the highest. With display and font
             // checked, "0011" gives 3, sent as "03".
             string BinString = b4 + b3 + b2 + b1;
-            string s = IntToHex(BinToInt(BinString));
-            result = s;
+            string result = IntToHex(BinToInt(BinString));
 
             btDisplay.Text = "Set Display " + cbDisplay.Tag + " " + cbFont.Tag + " " + cbDisplayOffReading.Tag;
             exBarGroupDisplay.Text = "Display[" + result + "]";
@@ -1289,61 +1276,29 @@ namespace TorviTec
 
         private bool SetBluetoothName(string BTName)
         {
-            int Steps = 0;
             bool bb = false;
-            try
+            InfoCommand = 2;
+            InfoAdd2("> $$$");
+            // This first command is sent with the final argument false, unlike the rest of the
+            // sequence.
+            bb = SendFString_COM("$$$", false, 0, false);
+            // Each step runs only if the previous reply held its expected word: CMD, then AOK
+            // twice. The result is that of the last step tried.
+            if (bb && TagString.Contains("CMD"))
             {
-
-                InfoCommand = 2;
-                InfoAdd2("> $$$");
-                // This first command is sent with the final argument false, unlike the rest of the
-                // sequence.
-                bb = SendFString_COM("$$$", false, 0, false);
-                // Each step runs only if the previous reply held its expected word: CMD, then AOK
-                // twice, then END. The result is that of the last step tried.
-                if (bb && TagString.Contains("CMD"))
+                InfoAdd2("> s-," + BTName);
+                bb = SendFString_COM("s-," + BTName, false, 0, true);
+                if (bb && TagString.Contains("AOK"))
                 {
-                    InfoAdd2("> s-," + BTName);
-                    bb = SendFString_COM("s-," + BTName, false, 0, true);
+                    InfoAdd2("> sy,0001");
+                    bb = SendFString_COM("sy,0001", false, 0, true);
                     if (bb && TagString.Contains("AOK"))
                     {
-                        InfoAdd2("> sy,0001");
-                        bb = SendFString_COM("sy,0001", false, 0, true);
-                        if (bb && TagString.Contains("AOK"))
-                        {
-                            InfoAdd2("> ---");
-                            bb = SendFString_COM("---", false, 0, true);
-                            if (bb && TagString.Contains("END"))
-                            {
-                                Steps = 666;
-                            }
-                            else
-                            {
-                                Steps += 1;
-                            }
-                        }
-                        else
-                        {
-                            Steps += 1;
-                        }
+                        InfoAdd2("> ---");
+                        bb = SendFString_COM("---", false, 0, true);
                     }
-                    else
-                    {
-                        Steps += 1;
-                    }
-
                 }
-                else
-                {
-                    Steps += 1;
-                }
-
             }
-            finally
-            {
-            }
-
-            // Steps only counts inside this method and does not change the return value.
             return bb;
         }
 

@@ -244,9 +244,7 @@ namespace TorviTec
 			int.TryParse(value, out index);
 
 			// A code missing from the table yields "unknown" rather than throwing.
-			string value2 = MyTagTyp.ContainsKey(index) ? MyTagTyp[index] : "unknown";
-
-			return value2;
+			return MyTagTyp.ContainsKey(index) ? MyTagTyp[index] : "unknown";
 		}
 
 
@@ -267,7 +265,6 @@ namespace TorviTec
 
 		private void MyPortErrorReceived(object sender, string Error)
 		{
-			String Fehler = Error;
 		}
 
 		private void ExitItem_Click(object sender, EventArgs e)
@@ -399,14 +396,7 @@ namespace TorviTec
 
 			WriteIni();
 
-			try
-			{
-				SerialPort1.Close();
-			}
-			catch (Exception ex)
-			{
-				throw;
-			}
+			SerialPort1.Close();
 		}
 
 		private void frmMain_FormClosing(object sender, FormClosingEventArgs e)
@@ -420,7 +410,6 @@ namespace TorviTec
 		/// </summary>
 		public static List<string> GetComAvailable()
 		{
-			Microsoft.Win32.RegistryKey localMachine = null;
 			Microsoft.Win32.RegistryKey key = null;
 			List<string> availableComPorts = new List<string>();
 
@@ -441,11 +430,6 @@ namespace TorviTec
 			}
 			finally
 			{
-				if (localMachine != null)
-				{
-					localMachine.Close();
-				}
-
 				if (key != null)
 				{
 					key.Close();
@@ -545,11 +529,6 @@ namespace TorviTec
 			}
 			finally
 			{
-				if (allCOM != null)
-				{
-					allCOM = null;
-				}
-
 				if (key != null)
 				{
 					key.Close();
@@ -615,25 +594,15 @@ namespace TorviTec
 			// whatever values they already had or were read before the failure.
 			if (!b1)
 			{
-				int tmpInt = 19200;
 				spComportValue = "COM1";
 				cbSound.Checked = true;
 
 				cbFrage.Checked = true;
 
-
-				if (tmpInt <= 0)
-				{
-					tmpInt = 19200;
-				}
-
-				SerialPort1.BaudRate = tmpInt;
+				SerialPort1.BaudRate = 19200;
 
 				SaveFileDir = AppDir;
 				SendTimeout = "3000";
-
-				if (String.IsNullOrEmpty(SendTimeout))
-					SendTimeout = "3000";
 
 				buttonItem1.Text = "Send Timeout(" + SendTimeout + ")";
 
@@ -970,7 +939,7 @@ namespace TorviTec
 
 					// SendTimeout must be a positive integer. A non-number throws FormatException,
 					// which is not caught here.
-					SendTimer.Interval = (Convert.ToInt32(SendTimeout));
+					SendTimer.Interval = Convert.ToInt32(SendTimeout);
 
 					InfoAddEx(buttonItem1.Text, InfoCommand);
 
