@@ -753,9 +753,9 @@ namespace TorviTec
 
         private void button3_Click_1(object sender, EventArgs e)
         {
-            tmpNFCBlock = "05";
-            tmpNFCCommand = "0000000000000000";
-            tmpTimer.Enabled = true;
+            NFCWriteBlock = "05";
+            NFCWriteHex = "0000000000000000";
+            NFCWriteTimer.Enabled = true;
         }
 
         /// <summary>

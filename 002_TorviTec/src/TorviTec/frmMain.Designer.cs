@@ -13,7 +13,7 @@ namespace TorviTec
 			this.components = new System.ComponentModel.Container();
 			this.timer1 = new System.Windows.Forms.Timer(this.components);
 			this.SendTimer = new System.Windows.Forms.Timer(this.components);
-			this.tmpTimer = new System.Windows.Forms.Timer(this.components);
+			this.NFCWriteTimer = new System.Windows.Forms.Timer(this.components);
 			this.RTimer = new System.Windows.Forms.Timer(this.components);
 			this.SerialPort1 = new System.IO.Ports.SerialPort(this.components);
 			this.SFileDialog1 = new System.Windows.Forms.SaveFileDialog();
@@ -114,9 +114,9 @@ namespace TorviTec
 			// 
 			this.SendTimer.Tick += new System.EventHandler(this.SendTimer_Tick);
 			// 
-			// tmpTimer
+			// NFCWriteTimer
 			// 
-			this.tmpTimer.Tick += new System.EventHandler(this.tmpTimer_Tick);
+			this.NFCWriteTimer.Tick += new System.EventHandler(this.NFCWriteTimer_Tick);
 			// 
 			// RTimer
 			// 

@@ -286,10 +286,11 @@ namespace TorviTec
 
         private void myNFCWriteData(object sender, string Data, string Blocknr, string Blocklength)
         {
-            tmpNFCCommand = Data;
-            tmpNFCBlock = Blocknr;
-            // The write runs later on tmpTimer's tick, outside the event that delivered the data.
-            tmpTimer.Enabled = true;
+            NFCWriteHex = Data;
+            NFCWriteBlock = Blocknr;
+            // The write runs later on NFCWriteTimer's tick, outside the event that delivered the
+            // data.
+            NFCWriteTimer.Enabled = true;
         }
 
         private void SendDataToNFC(string nfcdata)
@@ -756,9 +757,9 @@ namespace TorviTec
             }
         }
 
-        private void tmpTimer_Tick(object sender, EventArgs e)
+        private void NFCWriteTimer_Tick(object sender, EventArgs e)
         {
-            tmpTimer.Enabled = false;
+            NFCWriteTimer.Enabled = false;
 
             string buff = string.Empty;
             bool bb = false;
@@ -766,22 +767,22 @@ namespace TorviTec
             int dispLen = 0;
             // The start block comes from a decimal string and is written back with "D2", so "4"
             // gives "04".
-            int BNr = Convert.ToInt32(tmpNFCBlock);
+            int BNr = Convert.ToInt32(NFCWriteBlock);
 
-            if (tmpNFCCommand.Length % 8 != 0)
+            if (NFCWriteHex.Length % 8 != 0)
             {
-                tmpNFCCommand = GetFillUp(tmpNFCCommand);
+                NFCWriteHex = GetFillUp(NFCWriteHex);
             }
 
             // Each 8 hex characters (4 bytes) are written to one block. A 20-character message is
             // padded to 24 and goes out as "tw 04 01 ...", "tw 05 01 ..." and "tw 06 01 ..." when
             // it starts at block 4.
-            if (tmpNFCCommand.Length % 8 == 0)
+            if (NFCWriteHex.Length % 8 == 0)
             {
-                dispLen = tmpNFCCommand.Length / 8;
+                dispLen = NFCWriteHex.Length / 8;
                 for (int z = 1; z <= dispLen; z++)
                 {
-                    buff = tmpNFCCommand.Substring(u, 8);
+                    buff = NFCWriteHex.Substring(u, 8);
                     u += 8;
                     InfoAdd1("tw " + (BNr + z - 1).ToString("D2") + " 01 " + buff);
 

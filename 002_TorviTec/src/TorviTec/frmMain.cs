@@ -32,8 +32,8 @@ namespace TorviTec
 		private string SendTimeout = "2000";
 		private string TagString = string.Empty;
 		private string VersionNr = string.Empty;
-		private string tmpNFCCommand = string.Empty;
-		private string tmpNFCBlock = string.Empty;
+		private string NFCWriteHex = string.Empty;
+		private string NFCWriteBlock = string.Empty;
 		private string MultiPenCommand = string.Empty;
 
 		int BlockAnzahl = 0;
@@ -132,7 +132,7 @@ namespace TorviTec
 		private DevComponents.DotNetBar.CheckBoxItem cbFrage;
 		private DevComponents.DotNetBar.CheckBoxItem cbExtra;
 		private DevComponents.DotNetBar.CheckBoxItem cbCheckMemory;
-		private System.Windows.Forms.Timer tmpTimer;
+		private System.Windows.Forms.Timer NFCWriteTimer;
 		private System.Windows.Forms.Button button1;
 		private System.Windows.Forms.Timer RTimer;
 		private System.Windows.Forms.ToolStripStatusLabel txtRecheckCount;
