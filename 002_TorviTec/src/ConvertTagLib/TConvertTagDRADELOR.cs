@@ -220,23 +220,23 @@ namespace ConvertTagLib
         /// </summary>
         private void BinaerValue()
         {
-            if (String.IsNullOrEmpty(HNatCode) == true)
+            if (String.IsNullOrEmpty(HNatCode))
             {
                 return;
             }
-            if (String.IsNullOrEmpty(HCouCode) == true)
+            if (String.IsNullOrEmpty(HCouCode))
             {
                 return;
             }
-            if (String.IsNullOrEmpty(HDaBlock) == true)
+            if (String.IsNullOrEmpty(HDaBlock))
             {
                 return;
             }
-            if (String.IsNullOrEmpty(HReCode) == true)
+            if (String.IsNullOrEmpty(HReCode))
             {
                 return;
             }
-            if (String.IsNullOrEmpty(HAnimal) == true)
+            if (String.IsNullOrEmpty(HAnimal))
             {
                 return;
             }
@@ -307,7 +307,7 @@ namespace ConvertTagLib
             Data_Check_CRC = "0000000000000000000000000000000000000000000000000000000000000000";
             // BinaerIn bypasses the packed fields. The ISO conversions clear it, so it must be
             // assigned before the last field setter that runs ahead of Active = true.
-            if (String.IsNullOrEmpty(BinaerIn) == true)
+            if (String.IsNullOrEmpty(BinaerIn))
             {
                 Data_Check_CRC = BNatCode.Substring(0, 38) +
                      BCouCode.Substring(0, 10) +
@@ -397,7 +397,7 @@ namespace ConvertTagLib
                 BinNC += IntToBin(HexToInt(Data.Substring(8, 4)), 16);
                 BinNC += IntToBin(HexToInt(Data.Substring(12, 4)), 16);
 
-                if (Reverse == true)
+                if (Reverse)
                 {
                     DataISO = GetInverted(BinNC);
                 }
@@ -429,7 +429,6 @@ namespace ConvertTagLib
         {
 
            StringBuilder BinOut = new StringBuilder();
-           string zback = String.Empty;
 
             if (Data.Length % 2 != 0)
                 throw new ArgumentException("The length must be a multiple of 2", "Data");
@@ -439,8 +438,7 @@ namespace ConvertTagLib
                 BinOut.Append(IntToBin(HexToInt(Data.Substring(i, 2)), 8));
             }
 
-           zback = BinOut.ToString();
-            return zback;
+            return BinOut.ToString();
         }
 
         /// <summary>
@@ -503,9 +501,9 @@ namespace ConvertTagLib
             int z2;
             int z3;
 
-            string zinv = ("00000000");
-            string zinv1 = ("00000000");
-            string zinv2 = ("00000000");
+            string zinv = "00000000";
+            string zinv1 = "00000000";
+            string zinv2 = "00000000";
             
             string zbin;
             string zbin1;
@@ -535,7 +533,7 @@ namespace ConvertTagLib
                 String zdigitBin = IntToBin(zdigitValue, 16);
                 zbit[0, i] = zdigitBin.Substring(12, 4);
 
-                zbin = (zbit[0, i]);
+                zbin = zbit[0, i];
                 z = 0;
                 for (int x = 0; x <= 3; x++)
                 {
@@ -756,9 +754,7 @@ namespace ConvertTagLib
         /// </summary>
         private int CalcA5557ToISO()
         {
-            int zerror = -1;
-
-            zerror = 0;
+            int zerror = 0;
             Block_1 = "";
             Block_2 = "";
             Block_3 = "";
@@ -788,9 +784,7 @@ namespace ConvertTagLib
         private int CalcQ5ToIso()
         {
 
-            int zerror = -1;
-
-            zerror = 0;
+            int zerror = 0;
             Block_1 = "";
             Block_2 = "";
             Block_3 = "";
@@ -816,9 +810,7 @@ namespace ConvertTagLib
         private int CalcHitagToISO()
         {
 
-            int zerror = -1;
-
-            zerror = 0;
+            int zerror = 0;
             Block_1 = "";
             Block_2 = "";
             Block_3 = "";
@@ -844,9 +836,7 @@ namespace ConvertTagLib
         /// </summary>
         private int CalcEM4305ToISO()
         {
-            int zerror = 0;
-
-            zerror = CalcHitagToISO();
+            int zerror = CalcHitagToISO();
             if (zerror == 0)
             {
                 Block_1 = GetHexBindatenGedreht(Block_1);
@@ -866,9 +856,7 @@ namespace ConvertTagLib
         /// </summary>
         private int CalcHitagMueToISO()
         {
-            int zerror = 0;
-            
-            zerror = CalcHitagToISO();
+            int zerror = CalcHitagToISO();
             if (zerror == 0)
             {
                 Block_1 = GetHexBindatenGedreht(Block_1);
@@ -1324,11 +1312,10 @@ namespace ConvertTagLib
         /// </summary>
         private int CalcHitag2ToUnique()
         {
-            int zerror = 0;
-            zerror = CalcHitagToUnique();
+            int zerror = CalcHitagToUnique();
             if ( zerror == 0 )
             {
-                Block_1 = ""+"02123456";
+                Block_1 = "02123456";
             }
             return zerror;
         }
@@ -1348,9 +1335,9 @@ namespace ConvertTagLib
             int z2;
             int z3;
 
-            string zinv = ("00000000");
-            string zinv1 = ("00000000");
-            string zinv2 = ("00000000");
+            string zinv = "00000000";
+            string zinv1 = "00000000";
+            string zinv2 = "00000000";
 
             string zbin;
             string zbin1;
@@ -1379,7 +1366,7 @@ namespace ConvertTagLib
                 String zdigitBin = IntToBin(zdigitValue, 16);
                 zbit[0, i] = zdigitBin.Substring(12, 4);
 
-                zbin = (zbit[0, i]);
+                zbin = zbit[0, i];
                 z = 0;
                 for (int x = 0; x <= 3; x++)
                 {
@@ -1596,9 +1583,9 @@ namespace ConvertTagLib
             int z2;
             int z3;
 
-            string zinv = ("00000000");
-            string zinv1 = ("00000000");
-            string zinv2 = ("00000000");
+            string zinv = "00000000";
+            string zinv1 = "00000000";
+            string zinv2 = "00000000";
 
             string zbin;
             string zbin1;
@@ -1627,7 +1614,7 @@ namespace ConvertTagLib
                 String zdigitBin = IntToBin(zdigitValue, 16);
                 zbit[0, i] = zdigitBin.Substring(12, 4);
 
-                zbin = (zbit[0, i]);
+                zbin = zbit[0, i];
                 z = 0;
                 for (int x = 0; x <= 3; x++)
                 {
@@ -1831,19 +1818,15 @@ namespace ConvertTagLib
         // Coding and Etc.
         private  byte[] ASCIIToByteArray(String str)
         {
-            byte[] zByteArray;
             // ASCIIEncoding turns characters above 0x7F into '?'.
             System.Text.ASCIIEncoding converter = new System.Text.ASCIIEncoding();
-            zByteArray = converter.GetBytes(str);
-            return zByteArray;
+            return converter.GetBytes(str);
         }
 
         public String ByteArrayToASCII(byte[] arr)
         {
-            String zsback = String.Empty;
             System.Text.ASCIIEncoding converter = new System.Text.ASCIIEncoding();
-            zsback = converter.GetString(arr, 0, arr.Length);
-            return zsback;
+            return converter.GetString(arr, 0, arr.Length);
         }
 
         public void ClearStringArray(ref string[] src)
@@ -1928,18 +1911,14 @@ namespace ConvertTagLib
         public String ASCIIToHex(String Input)
         {
 
-            string zback = String.Empty;
             StringBuilder outputstring = new StringBuilder();
-            string inputstring = Input;
-            for (int i = 0; i < inputstring.Length; i++)
+            for (int i = 0; i < Input.Length; i++)
             {
-                char nextchar = inputstring[i];
+                char nextchar = Input[i];
                 outputstring.Append(Convert.ToInt32(nextchar).ToString("X2"));
             }
 
-            zback = outputstring.ToString();
-
-            return zback;
+            return outputstring.ToString();
         }
 
         /// <summary>
@@ -1948,16 +1927,14 @@ namespace ConvertTagLib
         /// </summary>
         public String HexToASCII(String Input)
         {
-            String zback = String.Empty;
             StringBuilder outputstring = new StringBuilder();
 
             for (int i = 0; i <= Input.Length - 2; i += 2)
             {
-                outputstring.Append(Convert.ToChar(Convert.ToByte(Input.Substring(i, 2), 16))).ToString();
+                outputstring.Append(Convert.ToChar(Convert.ToByte(Input.Substring(i, 2), 16)));
             }
-            zback = outputstring.ToString();
 
-            return zback;
+            return outputstring.ToString();
         }
 
         /// <summary>
@@ -1965,9 +1942,7 @@ namespace ConvertTagLib
         /// </summary>
         public string BinToHexPDA(string bin)
         {
-            string Back = "";
-            Back = BinToIntEx(bin).ToString("X2");
-            return Back;
+            return BinToIntEx(bin).ToString("X2");
         }
 
         /// <summary>
@@ -1975,16 +1950,12 @@ namespace ConvertTagLib
         /// </summary>
         public string BinToHex4PDA(string bin)
         {
-            string Back = "";
-            Back = BinToIntEx(bin).ToString("X");
-            return Back;
+            return BinToIntEx(bin).ToString("X");
         }
 
         public string BinToHex4PDA4Digits(string bin)
         {
-            string Back = "";
-            Back = BinToIntEx(bin).ToString("X4");
-            return Back;
+            return BinToIntEx(bin).ToString("X4");
         }
 
         /// <summary>
@@ -2013,32 +1984,22 @@ namespace ConvertTagLib
         /// </summary>
         public string IntToBin(int Input, int OutputLength)
         {
-            String back = String.Empty;
-
-            back = Convert.ToString(Input, 2);
-            back = back.PadLeft(OutputLength, '0');
-            return back;
+            return Convert.ToString(Input, 2).PadLeft(OutputLength, '0');
         }
 
         public string Int64ToBin(Int64 Input, int OutputLength)
         {
-            String back = String.Empty;
-
-            back = Convert.ToString(Input, 2);
-            back = back.PadLeft(OutputLength, '0');
-            return back;
+            return Convert.ToString(Input, 2).PadLeft(OutputLength, '0');
         }
 
         /// <summary>
         /// Complements each bit character, and anything other than '0' becomes '0'. Any length
-        /// works, because ToCharArray replaces the 16-slot starting array.
+        /// works.
         /// </summary>
         public string GetBinaerInvert(string data)
         {
-            char[] zdata = new char[16];
+            char[] zdata = data.ToCharArray();
             string zback = "";
-
-            zdata = data.ToCharArray();
 
             for (int x = zdata.GetLowerBound(0); x <= zdata.GetUpperBound(0); x++)
             {
@@ -2057,12 +2018,12 @@ namespace ConvertTagLib
 
         public int HexToInt(string Input)
         {
-            return (Convert.ToInt32(Input, 16));
+            return Convert.ToInt32(Input, 16);
         }
 
         public string IntToHex(int Input)
         {
-            return (Input.ToString("X2"));
+            return Input.ToString("X2");
         }
 
         /// <summary>
@@ -2077,7 +2038,7 @@ namespace ConvertTagLib
 
             for (int i = 0; i <= input.Length - 1; i += 2)
             {
-                output[pos] = Convert.ToByte(input.Substring(i, 2).ToString(), 16);
+                output[pos] = Convert.ToByte(input.Substring(i, 2), 16);
                 pos = pos + 1;
             }
 
@@ -2096,10 +2057,8 @@ namespace ConvertTagLib
 
         public byte[] GetASCIIByte(String src)
         {
-            byte[] back;
             System.Text.ASCIIEncoding converter = new System.Text.ASCIIEncoding();
-            back = converter.GetBytes(src);
-            return back;
+            return converter.GetBytes(src);
         }
 
         /// <summary>
@@ -2118,8 +2077,7 @@ namespace ConvertTagLib
 
         public char[] GetASCIIChar(String src)
         {
-            char[] back = src.ToCharArray();
-            return back;
+            return src.ToCharArray();
         }
     }
 }
