@@ -8,7 +8,6 @@ Public Class frmMain
     Private TagString As String = String.Empty
     Dim AppDir As String = String.Empty
 
-    '-------------neu ----------------
     Dim scanline As String = ""
     Dim LoadFileDir As String = String.Empty
     Dim SaveFileDir As String = String.Empty
@@ -46,7 +45,7 @@ Public Class frmMain
     End Sub
 
     Private Sub ErrorChange()
-        InfoAdd(System.Convert.ToString("ErrorChange: ") & ErrorText)
+        InfoAdd("ErrorChange: " & ErrorText)
     End Sub
 
     'Hier erfolgt die Aufbereitung der TagInformation vom Reader...
@@ -62,7 +61,7 @@ Public Class frmMain
             InfoAdd(RecBuff)
             ' A reply holding both "." and ":" counts as a good read and skips the "[ERR]" check
             ' below.
-            If RecBuff.Contains(".") AndAlso RecBuff.Contains(":") AndAlso RecBuff.Contains(":") Then
+            If RecBuff.Contains(".") AndAlso RecBuff.Contains(":") Then
                 ' The counters live only as label text, so the labels must always hold plain
                 ' digits for ToInt32 to parse.
                 Count = System.Convert.ToInt32(lbCounterR.Text)
@@ -369,22 +368,20 @@ Public Class frmMain
 
         Dim Result As Boolean = False
 
-        Result = False
-
         ' Clearing the old reply and the port buffers first keeps an earlier answer from being
         ' credited to this command.
         ClearComData()
         ClearComBuffer()
 
         If (cbESC.Checked) Then
-            RData = System.Convert.ToString("@") & RData
+            RData = "@" & RData
         End If
 
         If cbCR.Checked Then
             RData = RData + vbCr
         End If
 
-        InfoAdd(System.Convert.ToString("Send -> Reader:") & RData)
+        InfoAdd("Send -> Reader:" & RData)
         ' The whole array is written, including the CR. For example, "sv" with CR ticked sends 3
         ' chars and TXToolStrip shows 3.
         SendFData_COM(RData.ToCharArray, RData.Length - 1)
@@ -509,7 +506,7 @@ Public Class frmMain
     End Sub
 
     Private Sub SendBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If e.KeyChar = ChrW(CType(Keys.Enter, Byte)) Then
+        If e.KeyChar = ChrW(Keys.Enter) Then
             btSend_Click(Nothing, Nothing)
         End If
     End Sub
@@ -599,7 +596,7 @@ Public Class frmMain
     Private Sub GetCommandFile()
         Dim fileName As String
 
-        fileName = LoadFileDir & System.Convert.ToString("\Command.txt")
+        fileName = LoadFileDir & "\Command.txt"
         GetFileListeEx1(cbSendBox, fileName)
 
     End Sub
@@ -639,7 +636,7 @@ Public Class frmMain
 
     Private Sub btManual_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btManual.Click
 
-        Dim FileStr As String = AppDir & System.Convert.ToString("\[TLB-30-Commands].pdf")
+        Dim FileStr As String = AppDir & "\[TLB-30-Commands].pdf"
 
         Try
             System.Diagnostics.Process.Start(FileStr)
@@ -683,7 +680,7 @@ Public Class frmMain
     End Sub
 
     Private Sub cbSendBox_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cbSendBox.KeyPress
-        If e.KeyChar = ChrW(CType(Keys.Enter, Byte)) Then
+        If e.KeyChar = ChrW(Keys.Enter) Then
             btSend_Click(Nothing, Nothing)
         End If
     End Sub
