@@ -104,7 +104,8 @@ namespace TorviTec.Tests
         [Fact]
         public void RecheckCountsAReplyLeftWithoutItsLineEnd()
         {
-            // A reply with no line end yet is left for RTimer, which counts it and takes no line.
+            // A reply with no line end yet is left for RecheckTimer, which counts it and takes no
+            // line.
             frm.GetType().GetField("scanline", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).SetValue(frm, "[SNR]:TLB-30 V1.06");
 
             frm.MyDataReceivedCOM(null, EventArgs.Empty);

@@ -30,9 +30,9 @@ namespace TorviTec
 
                     InfoCommand = 2;
 
-                    string[] value1 = Sendtext.Split(';');
+                    string[] commands = Sendtext.Split(';');
 
-                    foreach (string item in value1)
+                    foreach (string item in commands)
                     {
 
                         MultiPenCommand = item;

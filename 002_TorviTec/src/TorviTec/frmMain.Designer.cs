@@ -14,7 +14,7 @@ namespace TorviTec
 			this.timer1 = new System.Windows.Forms.Timer(this.components);
 			this.SendTimer = new System.Windows.Forms.Timer(this.components);
 			this.NFCWriteTimer = new System.Windows.Forms.Timer(this.components);
-			this.RTimer = new System.Windows.Forms.Timer(this.components);
+			this.RecheckTimer = new System.Windows.Forms.Timer(this.components);
 			this.SerialPort1 = new System.IO.Ports.SerialPort(this.components);
 			this.SFileDialog1 = new System.Windows.Forms.SaveFileDialog();
 			this.bar1 = new DevComponents.DotNetBar.Bar();
@@ -25,7 +25,7 @@ namespace TorviTec
 			this.btPortSettings = new DevComponents.DotNetBar.ButtonItem();
 			this.cbSound = new DevComponents.DotNetBar.CheckBoxItem();
 			this.cbFrage = new DevComponents.DotNetBar.CheckBoxItem();
-			this.cbExtra = new DevComponents.DotNetBar.CheckBoxItem();
+			this.cbCheckEndCR = new DevComponents.DotNetBar.CheckBoxItem();
 			this.cbCheckMemory = new DevComponents.DotNetBar.CheckBoxItem();
 			this.cbShowExtra = new DevComponents.DotNetBar.CheckBoxItem();
 			this.cbAutoOpenHTML = new DevComponents.DotNetBar.CheckBoxItem();
@@ -118,10 +118,10 @@ namespace TorviTec
 			// 
 			this.NFCWriteTimer.Tick += new System.EventHandler(this.NFCWriteTimer_Tick);
 			// 
-			// RTimer
+			// RecheckTimer
 			// 
-			this.RTimer.Interval = 500;
-			this.RTimer.Tick += new System.EventHandler(this.RTimer_Tick);
+			this.RecheckTimer.Interval = 500;
+			this.RecheckTimer.Tick += new System.EventHandler(this.RecheckTimer_Tick);
 			// 
 			// SerialPort1
 			// 
@@ -143,7 +143,7 @@ namespace TorviTec
 				this.btPortSettings,
 				this.cbSound,
 				this.cbFrage,
-				this.cbExtra,
+				this.cbCheckEndCR,
 				this.cbCheckMemory,
 				this.cbShowExtra,
 				this.cbAutoOpenHTML,
@@ -189,10 +189,10 @@ namespace TorviTec
 			this.cbFrage.AutoSize = true;
 			this.cbFrage.Text = "Bluetooth connect question";
 			// 
-			// cbExtra
+			// cbCheckEndCR
 			// 
-			this.cbExtra.AutoSize = true;
-			this.cbExtra.Text = "Check End CR";
+			this.cbCheckEndCR.AutoSize = true;
+			this.cbCheckEndCR.Text = "Check End CR";
 			// 
 			// cbCheckMemory
 			// 

@@ -64,7 +64,7 @@ namespace TorviTec
             IsNoCheck = false;
             IsSonder = false;
             MultiPenCommand = "sv";
-            RTimer.Enabled = false;
+            RecheckTimer.Enabled = false;
             InfoCommand = 1;
             if (!SerialPort1.IsOpen)
             {
@@ -422,7 +422,7 @@ namespace TorviTec
             tokenSource.Cancel();
 
             TagString = scanline;
-            if (cbExtra.Checked)
+            if (cbCheckEndCR.Checked)
             {
                 foreach (string s in scanline.Split('\r'))
                 {
@@ -432,7 +432,7 @@ namespace TorviTec
                         scanline = "";
                     }
                 }
-                RTimer.Enabled = true;
+                RecheckTimer.Enabled = true;
             }
             else
             {
@@ -456,7 +456,7 @@ namespace TorviTec
             tokenSource.Cancel();
             TagString = scanline;
 
-            if (cbExtra.Checked)
+            if (cbCheckEndCR.Checked)
             {
                 string[] s = scanline.Split('\r');
                 if (s.Length > 2)
@@ -473,8 +473,8 @@ namespace TorviTec
                 else
                 {
                     // Runs at most once: only the first CR-terminated line is taken per call. If
-                    // no CR has arrived yet, nothing is dispatched and RTimer is armed to look at
-                    // the buffer again.
+                    // no CR has arrived yet, nothing is dispatched and RecheckTimer is armed to look
+                    // at the buffer again.
                     for (int i = 0; i < 1; i++)
                     {
                         int N = scanline.IndexOf('\r');
@@ -485,13 +485,13 @@ namespace TorviTec
                         if (!string.IsNullOrEmpty(packet))
                         {
                             ComRec(packet);
-                            // Returning here leaves RTimer off, so a fragment left after this line
-                            // waits for the next DataReceived event.
+                            // Returning here leaves RecheckTimer off, so a fragment left after this
+                            // line waits for the next DataReceived event.
                             return;
                         }
                     }
 
-                    RTimer.Enabled = true;
+                    RecheckTimer.Enabled = true;
                 }
 
             }
@@ -802,11 +802,11 @@ namespace TorviTec
 
         }
 
-        private void RTimer_Tick(object sender, EventArgs e)  // extra reckeck
+        private void RecheckTimer_Tick(object sender, EventArgs e)
         {
             // Fallback for data that MyDataReceivedCOM left in the buffer. The counter shown in
             // the text box counts how often that happened.
-            RTimer.Enabled = false;
+            RecheckTimer.Enabled = false;
             if (!string.IsNullOrEmpty(scanline))
             {
                 CheckReceiveDataExtra();
@@ -843,19 +843,19 @@ namespace TorviTec
 
             // Must run after the combo box is filled, because CheckSPP compares against
             // cbComportBox.Items.
-            List<string> ll = GetComNamesWithCheck();
+            List<string> comNames = GetComNamesWithCheck();
 
             MyComText = string.Empty;
-            for (int u = 0; u <= ll.Count - 1; u++)
+            for (int u = 0; u <= comNames.Count - 1; u++)
             {
-                bool b = CheckSPP(ll[u].Trim());
+                bool b = CheckSPP(comNames[u].Trim());
                 if (b)
                 {
-                    MyComText += ll[u] + "'SPP'\r";
+                    MyComText += comNames[u] + "'SPP'\r";
                 }
                 else
                 {
-                    MyComText += ll[u] + "\r";
+                    MyComText += comNames[u] + "\r";
                 }
             }
 
@@ -864,19 +864,19 @@ namespace TorviTec
         private void FillComportComboBoxUSB()
         {
             cbComportBox.DataSource = null;
-            List<string> ll = GetComNamesWithCheck();
+            List<string> comNames = GetComNamesWithCheck();
 
             // Replaced with the whole list on each refresh, one CR between names.
-            MyComText = string.Join("\r", ll);
+            MyComText = string.Join("\r", comNames);
 
-            if (ll.Count == 0)
+            if (comNames.Count == 0)
             {
                 cbComportBox.Items.Clear();
                 cbComportBox.Items.Add("ERROR: No COM ports exist");
             }
             else
             {
-                cbComportBox.DataSource = ll.ToArray();
+                cbComportBox.DataSource = comNames.ToArray();
             }
 
         }
@@ -925,14 +925,14 @@ namespace TorviTec
                     // Only entries of the Windows Ports device setup class are considered.
                     if (string.Equals(deviceGUID, "{4d36e978-e325-11ce-bfc1-08002be10318}", StringComparison.InvariantCulture))
                     {
-                        string[] ss = deviceId.Split('&');
+                        string[] idFields = deviceId.Split('&');
 
                         // The fifth "&" field of the DeviceID holds the Bluetooth address before
                         // its first "_". Fewer than five fields means the entry is skipped.
-                        if (ss.Length >= 5)
+                        if (idFields.Length >= 5)
                         {
-                            string[] ss2 = ss[4].Split('_');
-                            string btAddressString = ss2[0];
+                            string[] addressFields = idFields[4].Split('_');
+                            string btAddressString = addressFields[0];
 
                             System.Text.RegularExpressions.Match comPort = reg.Match(deviceName);
                             string portName = "";

@@ -130,11 +130,11 @@ namespace TorviTec
 		private System.IO.Ports.SerialPort SerialPort1;
 		private System.Windows.Forms.Timer SendTimer;
 		private DevComponents.DotNetBar.CheckBoxItem cbFrage;
-		private DevComponents.DotNetBar.CheckBoxItem cbExtra;
+		private DevComponents.DotNetBar.CheckBoxItem cbCheckEndCR;
 		private DevComponents.DotNetBar.CheckBoxItem cbCheckMemory;
 		private System.Windows.Forms.Timer NFCWriteTimer;
 		private System.Windows.Forms.Button button1;
-		private System.Windows.Forms.Timer RTimer;
+		private System.Windows.Forms.Timer RecheckTimer;
 		private System.Windows.Forms.ToolStripStatusLabel txtRecheckCount;
 		private DevComponents.DotNetBar.CheckBoxItem cbShowExtra;
 		private System.Windows.Forms.ComboBox cbComportBox;
@@ -351,9 +351,9 @@ namespace TorviTec
 		private void LoadTagList(string filename)
 		{
 			int intPos = 0;
-			string value1 = string.Empty;
-			string value2 = string.Empty;
-			string value3 = string.Empty;
+			string line = string.Empty;
+			string key = string.Empty;
+			string text = string.Empty;
 
 			System.IO.FileStream fs = new System.IO.FileStream(filename, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read);
 			System.IO.StreamReader sr = new System.IO.StreamReader(fs);
@@ -363,15 +363,15 @@ namespace TorviTec
 			{
 				while (!(sr.EndOfStream))
 				{
-					value1 = sr.ReadLine();
+					line = sr.ReadLine();
 
-					intPos = value1.IndexOf("=");
+					intPos = line.IndexOf("=");
 
 					if (intPos >= 0)
 					{
-						value2 = value1.Substring(0, intPos);
-						value3 = value1.Substring(intPos + 1).Trim();
-						MyTagListe.Add(Convert.ToInt32(value2), value3);
+						key = line.Substring(0, intPos);
+						text = line.Substring(intPos + 1).Trim();
+						MyTagListe.Add(Convert.ToInt32(key), text);
 					}
 				}
 			}
@@ -388,7 +388,7 @@ namespace TorviTec
 			cbConti.Checked = false;
 			cbContiLowLevel.Checked = false;
 			timer1.Enabled = false;
-			RTimer.Enabled = false;
+			RecheckTimer.Enabled = false;
 
 			// The selected port is copied back before WriteIni, so the port chosen in the combo is
 			// the one saved.
@@ -575,7 +575,7 @@ namespace TorviTec
 
 				buttonItem1.Text = "Send Timeout(" + SendTimeout + ")";
 
-				cbExtra.Checked = Ini.Settings.GetBool("Check End CR", true);
+				cbCheckEndCR.Checked = Ini.Settings.GetBool("Check End CR", true);
 				cbCheckMemory.Checked = Ini.Settings.GetBool("CheckMemoryStatus", false);
 				cbShowExtra.Checked = Ini.Settings.GetBool("ShowExtra", false);
 
@@ -606,7 +606,7 @@ namespace TorviTec
 
 				buttonItem1.Text = "Send Timeout(" + SendTimeout + ")";
 
-				cbExtra.Checked = true;
+				cbCheckEndCR.Checked = true;
 				cbCheckMemory.Checked = false;
 				cbShowExtra.Checked = false;
 
@@ -629,7 +629,7 @@ namespace TorviTec
 			Ini.Settings.SetValue("SendTimeout", SendTimeout);
 
 			Ini.Settings.SetValue("Bluetooth connect question", cbFrage.Checked);
-			Ini.Settings.SetValue("Check End CR", cbExtra.Checked);
+			Ini.Settings.SetValue("Check End CR", cbCheckEndCR.Checked);
 
 			Ini.Settings.SetValue("CheckMemoryStatus", cbCheckMemory.Checked);
 			Ini.Settings.SetValue("ShowExtra", cbShowExtra.Checked);
