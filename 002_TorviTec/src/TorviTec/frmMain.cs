@@ -481,11 +481,11 @@ namespace TorviTec
 						{
 							// Search ... each devices
 							Microsoft.Win32.RegistryKey subkey = subkeySearch2.OpenSubKey(subkeyParent2);
-							Microsoft.Win32.RegistryKey subkeyDeviceParamiters = subkey.OpenSubKey("Device Parameters");
+							Microsoft.Win32.RegistryKey subkeyDeviceParameters = subkey.OpenSubKey("Device Parameters");
 
-							if (subkeyDeviceParamiters != null)
+							if (subkeyDeviceParameters != null)
 							{
-								portname = (string)subkeyDeviceParamiters.GetValue("PortName");
+								portname = (string)subkeyDeviceParameters.GetValue("PortName");
 
 								if (!String.IsNullOrEmpty(portname))
 								{
@@ -509,9 +509,9 @@ namespace TorviTec
 								subkey.Close();
 							}
 
-							if (subkeyDeviceParamiters != null)
+							if (subkeyDeviceParameters != null)
 							{
-								subkeyDeviceParamiters.Close();
+								subkeyDeviceParameters.Close();
 							}
 						}
 
